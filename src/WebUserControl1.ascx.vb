@@ -133,11 +133,11 @@ Public Class pearch
         Dim pid As Integer = CInt(l.Text)
         Dim c As New ShoppingCart()
         If Request.Cookies.Item("uid") Is Nothing Then
-            Response.Write("<script>alert('\n 你尚未登录，请登录后再购买 \n');</script")
+            Response.Write("<script>alert('\n 你尚未登录，请登录后再购买 \n');</script>")
         Else
             Dim uid = Request.Cookies.Get("uid").Value
             c.shopcar_add(pid, uid)
-            Response.Write("<script>alert('\n 你所购商品已经加入购物车 \n');</script")
+            Response.Write("<script>alert('\n 你所购商品已经加入购物车 \n');</script>")
         End If
 
     End Sub

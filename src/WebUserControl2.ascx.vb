@@ -69,7 +69,7 @@ Public Class pinfo_add
         mycom.Parameters.Add(New OleDbParameter("@pmsg", pmsg))
         Try
             mycom.ExecuteNonQuery()
-            Response.Write("<script>alert('\n 添加成功 \n');</script")
+            Response.Write("<script>alert('\n 添加成功 \n');</script>")
         Catch ex As Exception
             mycon.Close()
             Response.Write(ex.Message())

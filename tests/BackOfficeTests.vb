@@ -74,7 +74,7 @@ Public Class BackOfficeTests
     Public Sub ProductsAreAddedWithOrWithoutAPicture()
         Dim admin As Browser = Browser.LoggedIn("login.aspx", "admin", "admin")
         admin.Open("pinfo_add.aspx")
-        Assert.Contains("添加成功", admin.Post("TextBox1", "橡皮", "DropDownList1", "文具", "TextBox2", "3", "TextBox3", "2.5", "TextBox4", "60", "TextBox6", "白色", "Button2", "添加"))
+        Assert.Contains("添加成功 \n');</script>", admin.Post("TextBox1", "橡皮", "DropDownList1", "文具", "TextBox2", "3", "TextBox3", "2.5", "TextBox4", "60", "TextBox6", "白色", "Button2", "添加"))
         Dim picture As Byte() = {&HFF, &HD8, &HFF, &HD9}
         admin.Open("pinfo_add.aspx")
         Assert.Contains("添加成功", admin.Post("TextBox1", "尺子", "DropDownList1", "文具", "TextBox2", "4", "TextBox3", "3.5", "TextBox4", "30", "file1", picture, "Button2", "添加"))

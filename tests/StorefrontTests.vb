@@ -81,7 +81,7 @@ Public Class StorefrontTests
     Public Sub AddingToTheCartNeedsALogin()
         Dim guest As New Browser
         guest.Open("pearch.aspx")
-        Assert.Contains("你尚未登录", guest.Post("DataList1$ctl00$Button3", "放入购物车"))
+        Assert.Contains("你尚未登录，请登录后再购买 \n');</script>", guest.Post("DataList1$ctl00$Button3", "放入购物车"))
         guest.Open("buyfrom.aspx?pid=3")
         Assert.Contains("你尚未登录", guest.Post("Button1", "放入购物车"))
         guest.Open("webform7.aspx")
@@ -89,7 +89,7 @@ Public Class StorefrontTests
 
         Dim shopper As Browser = Customer()
         shopper.Open("pearch.aspx")
-        Assert.Contains("你所购商品已经加入购物车", shopper.Post("DataList1$ctl00$Button3", "放入购物车"))
+        Assert.Contains("你所购商品已经加入购物车 \n');</script>", shopper.Post("DataList1$ctl00$Button3", "放入购物车"))
         shopper.Open("buyfrom.aspx?pid=3")
         Assert.Contains("你所购商品已经加入购物车", shopper.Post("Button1", "放入购物车"))
         Dim cart As String = shopper.Open("webform7.aspx")
