@@ -80,6 +80,7 @@ Public Class shopcar
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
 
         updatered()
+        BindGrid()
 
     End Sub
 

@@ -126,7 +126,7 @@ Public Class StorefrontTests
         shopper.Click("修改数量", , {shopper.Field("数据库原理", "txtcount"), "2"})
         Dim cart As String = shopper.Click("结算选中的商品", , {shopper.Field("数据库原理", "checkbox1"), "on", shopper.Field("钢笔", "checkbox1"), "on"})
         Assert.Contains("笔记本", cart)
-        Assert.DoesNotContain("钢笔", shopper.Open("webform7.aspx"))
+        Assert.DoesNotContain("钢笔", cart)
 
         Dim listid As String = Regex.Matches(admin.Open("webform1.aspx"), "<td>(\d{12})</td>").Select(Function(m) m.Groups(1).Value).Single(Function(id) Not before.Contains(id))
         Assert.StartsWith(Date.Now.ToString("yyyyMMdd"), listid)
