@@ -25,11 +25,10 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbParameter
-        Public ReadOnly ParameterName As String
         Public ReadOnly Value As Object
 
+        ' OleDb binds by position: the name is not used.
         Public Sub New(ByVal name As String, ByVal value As Object)
-            ParameterName = name
             Me.Value = value
         End Sub
     End Class
