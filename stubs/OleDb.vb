@@ -75,7 +75,7 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ' Jet's words as the pages write them, in SQLite's; string literals stay as they are.
-        Friend Shared Function JetToSqlite(ByVal sql As String) As String
+        Private Shared Function JetToSqlite(ByVal sql As String) As String
             Dim updated As String = Regex.Match(sql, "^\s*UPDATE\s+(\w+)\s", RegexOptions.IgnoreCase).Groups(1).Value
             Dim parts() As String = Regex.Split(sql, "('(?:[^']|'')*')")
             For i As Integer = 0 To parts.Length - 1 Step 2
@@ -132,13 +132,8 @@ Namespace Global.System.Data.OleDb
             SelectCommand = New OleDbCommand(sql, connection)
         End Sub
 
-        Public Function Fill(ByVal dataSet As DataSet) As Integer
-            Using command As SqliteCommand = SelectCommand.ToSqlite()
-                Return New SqliteDataAdapter(command).Fill(dataSet)
-            End Using
-        End Function
-
-        Public Function Fill(ByVal dataSet As DataSet, ByVal startRecord As Integer, ByVal maxRecords As Integer, ByVal srcTable As String) As Integer
+        ' As OleDb's: maxRecords 0 reads every row from startRecord on.
+        Public Function Fill(ByVal dataSet As DataSet, Optional ByVal startRecord As Integer = 0, Optional ByVal maxRecords As Integer = 0, Optional ByVal srcTable As String = "Table") As Integer
             Using command As SqliteCommand = SelectCommand.ToSqlite()
                 Return New SqliteDataAdapter(command).Fill(dataSet, startRecord, maxRecords, srcTable)
             End Using
