@@ -132,10 +132,10 @@ Public Class pearch
         Dim l As System.Web.UI.WebControls.Label = e.Item.FindControl("pid")
         Dim pid As Integer = CInt(l.Text)
         Dim c As New ShoppingCart()
-        If Request.Cookies.Item("uid") Is Nothing Then
+        If Session("uid") Is Nothing Then
             Response.Write("<script>alert('\n 你尚未登录，请登录后再购买 \n');</script>")
         Else
-            Dim uid = Request.Cookies.Get("uid").Value
+            Dim uid = Session("uid")
             c.shopcar_add(pid, uid)
             Response.Write("<script>alert('\n 你所购商品已经加入购物车 \n');</script>")
         End If

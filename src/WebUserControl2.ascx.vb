@@ -30,7 +30,7 @@ Public Class pinfo_add
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置以下代码以初始化页面
-        If Request.Cookies.Get("pro").Value = "3" Then
+        If Session("pro") Is Nothing OrElse Session("pro") = "3" Then
             Response.Redirect("NOpro.htm")
             Exit Sub
         End If

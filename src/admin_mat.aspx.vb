@@ -42,8 +42,8 @@ Public Class admininfo_mat
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim cname As String
         cname = ""
-        If Not Request.Cookies.Get("pro") Is Nothing Then
-            cname = Request.Cookies.Get("pro").Value
+        If Not Session("pro") Is Nothing Then
+            cname = Session("pro")
         End If
         If cname <> "1" Then
             Response.Redirect("NOpro.htm")

@@ -63,11 +63,11 @@ Public Class buyfrom
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim mysql As New ShoppingCart
-        If Request.Cookies.Item("uid") Is Nothing Then
+        If Session("uid") Is Nothing Then
             Response.Write("<script>alert('\n 你尚未登录，请登录后再购买 \n');</script>")
         Else
             Dim userid As Object
-            userid = Request.Cookies.Get("uid").Value
+            userid = Session("uid")
             mysql.shopcar_add(ViewState.Item("pid"), userid)
             Response.Write("<script>alert('\n 你所购商品已经加入购物车 \n');</script>")
         End If

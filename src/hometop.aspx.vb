@@ -25,7 +25,7 @@ Public Class hometop
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Put user code to initialize the page here
         Dim myadm As String
-        myadm = Request.Cookies.Get("name").Value
+        myadm = Session("name")
         Response.Write("欢迎你：" & myadm)
     End Sub
 

@@ -58,8 +58,9 @@ Public Class WebForm1
                 netpasswd = Web.Security.FormsAuthentication.HashPasswordForStoringInConfigFile(TextBox2.Text, "MD5")
                 If netpasswd = combreader.Item("spwd") Then
 
-                    Response.Cookies.Item("name").Value = combreader.Item("sname")
-                    Response.Cookies.Item("pro").Value = combreader.Item("spro")
+                    Session("name") = combreader.Item("sname")
+                    Session("pro") = combreader.Item("spro")
+                    mycon.Close()
                     Response.Redirect("admin_mat.htm")
                 Else
                     Labelmsg.Text = "请输入正确的密码"

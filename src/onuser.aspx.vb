@@ -22,7 +22,7 @@ Public Class onuser
         Dim combreader As OleDbDataReader = comb.ExecuteReader
         Dim hasrow As Boolean = combreader.Read()
         If hasrow Then
-            Response.Cookies.Item("uid").Value = combreader.Item("id")
+            Session("uid") = combreader.Item("id")
             Response.Cookies.Item("uname").Value = TextBox1.Text
         Else
             Labelmsg.Text = "用户名或密码错误"

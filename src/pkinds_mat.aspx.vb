@@ -27,7 +27,7 @@ Public Class pkinds_mat
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Request.Cookies.Get("pro").Value = "3" Then
+        If Session("pro") Is Nothing OrElse Session("pro") = "3" Then
             Response.Redirect("NOpro.htm")
         Else
             If Not IsPostBack Then

@@ -35,6 +35,9 @@ Public Class salelist_mat
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
+        If Session("pro") Is Nothing Then
+            Response.Redirect("NOpro.htm")
+        End If
         If Not IsPostBack Then
             Me.ViewState("sql") = "SELECT * FROM tab_salelist "
             BindGrid()

@@ -29,6 +29,9 @@ Public Class WebForm3
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
+        If Session("pro") Is Nothing Then
+            Response.Redirect("NOpro.htm")
+        End If
         Dim mystr As String = Request("id")
 
         BindRed(mystr)

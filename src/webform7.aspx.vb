@@ -40,12 +40,12 @@ Public Class shopcar
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
 
-        If Request.Cookies("uid") Is Nothing Then
+        If Session("uid") Is Nothing Then
 
             Response.Redirect("onuser.aspx")
 
         Else
-            Me.ViewState("userid") = Request.Cookies("uid").Value
+            Me.ViewState("userid") = Session("uid")
 
             If Not IsPostBack Then
                 BindGrid()

@@ -5,7 +5,7 @@ Public Class BackOfficeTests
     Public Sub AdminLogin()
         Dim admin As Browser = Browser.LoggedIn("login.aspx", "admin", "admin")
         Assert.Equal("/admin_mat.htm", admin.Location)
-        Assert.Equal("1", admin.Cookie("pro"))
+        Assert.Null(admin.Cookie("pro"))
         Assert.Contains("请输入正确的密码", Browser.LoggedIn("login.aspx", "admin", "wrong").Page)
         Assert.Contains("请填写正确的用户名和密码", Browser.LoggedIn("login.aspx", "admin", "").Page)
         Assert.Contains("你还没有注册", Browser.LoggedIn("login.aspx", "nobody", "x").Page)
@@ -20,6 +20,11 @@ Public Class BackOfficeTests
             Assert.Equal("NOpro.htm", clerk.Location.Split("/").Last())
         Next
         Assert.Contains("clerk", Browser.LoggedIn("login.aspx", "admin", "admin").Open("admin_mat.aspx"))
+        Dim guest As New Browser
+        For Each page In {"admin_mat.aspx", "pkinds_mat.aspx", "pinfo_mat.aspx", "pinfo_add.aspx", "webform1.aspx", "saleinfo.aspx?id=202608010001"}
+            guest.Open(page)
+            Assert.Equal("NOpro.htm", guest.Location.Split("/").Last())
+        Next
     End Sub
 
     <Fact>
@@ -27,6 +32,7 @@ Public Class BackOfficeTests
         Dim admin As Browser = Browser.LoggedIn("login.aspx", "admin", "admin")
         Assert.Contains("欢迎你：admin", admin.Open("hometop.aspx"))
         Assert.Contains("open('index.aspx')", admin.Click("商店首页"))
+        Assert.Contains("欢迎你：", New Browser().Open("hometop.aspx"))
     End Sub
 
     <Fact>

@@ -71,7 +71,7 @@ Public Class StorefrontTests
     Public Sub CustomerLogin()
         Dim customer As Browser = Browser.LoggedIn("onuser.aspx", "zhangsan", "123456")
         Assert.Equal("/pearch.aspx", customer.Location)
-        Assert.Equal("1", customer.Cookie("uid"))
+        Assert.Null(customer.Cookie("uid"))
         Assert.Equal("zhangsan", customer.Cookie("uname"))
         Assert.Contains("用户名或密码错误", Browser.LoggedIn("onuser.aspx", "zhangsan", "wrong").Page)
         Assert.Contains("请填写正确的用户名和密码", Browser.LoggedIn("onuser.aspx", "zhangsan", "").Page)
