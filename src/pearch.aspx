@@ -18,7 +18,7 @@
 <asp:DataList id="DataList1" runat="server" RepeatColumns="3" CellPadding="10">
 <ItemTemplate>
 <asp:Image id="pimg" runat="server" Width="100" ImageUrl='<%# Eval("pimg") %>' /><br>
-<asp:HyperLink id="pname" runat="server" NavigateUrl='<%# Eval("id", "buyfrom.aspx?pid={0}") %>' Text='<%# Eval("pname") %>' /><br>
+<asp:HyperLink id="pname" runat="server" NavigateUrl='<%# Eval("id", "buyfrom.aspx?pid={0}") %>' Text='<%# Server.HtmlEncode(Eval("pname", "{0}")) %>' /><br>
 原价：￥<%# Eval("price", "{0:0.00}") %> 折扣价：￥<%# Eval("lprice", "{0:0.00}") %><br>
 <%# Eval("pmsg") %><br>
 编号：<asp:Label id="pid" runat="server" Text='<%# Eval("id") %>' />

@@ -50,9 +50,9 @@ Public Class WebForm3
 
         Response.Write("定单号：" & mydtable.Rows(0).Item("lid"))
         Response.Write("<br>")
-        Response.Write("姓名：" & mydtable.Rows(0).Item("uname"))
+        Response.Write("姓名：" & Server.HtmlEncode(mydtable.Rows(0).Item("uname").ToString()))
         Response.Write("<br>")
-        Response.Write("地址：" & mydtable.Rows(0).Item("address"))
+        Response.Write("地址：" & Server.HtmlEncode(mydtable.Rows(0).Item("address").ToString()))
         Response.Write("<table  Width=528px border=1 BorderColor=Black >")
 
         Response.Write("<tr align=center>")
@@ -72,9 +72,9 @@ Public Class WebForm3
         Dim i
         For i = 0 To mydtable.Rows.Count - 1
             Response.Write("<tr>")
-            Response.Write("<td>" & mydtable.Rows(i).Item(0))
+            Response.Write("<td>" & Server.HtmlEncode(mydtable.Rows(i).Item(0).ToString()))
             Response.Write("</td>")
-            Response.Write("<td>" & mydtable.Rows(i).Item(1))
+            Response.Write("<td>" & Server.HtmlEncode(mydtable.Rows(i).Item(1).ToString()))
             Response.Write("</td>")
             Response.Write("<td>" & "￥" & Format(mydtable.Rows(i).Item(2), "#.00"))
             Response.Write("</td>")

@@ -7,7 +7,7 @@
 <asp:DataGrid id="DataGrid1" runat="server" AutoGenerateColumns="false" CellPadding="4">
 <Columns>
 <asp:BoundColumn DataField="ID" HeaderText="编号" />
-<asp:BoundColumn DataField="pname" HeaderText="商品名称" />
+<asp:TemplateColumn HeaderText="商品名称"><ItemTemplate><%# Server.HtmlEncode(Eval("pname", "{0}")) %></ItemTemplate></asp:TemplateColumn>
 <asp:BoundColumn DataField="pkinds" HeaderText="种类" />
 <asp:BoundColumn DataField="price" HeaderText="单价" DataFormatString="{0:0.00}" />
 <asp:BoundColumn DataField="lprice" HeaderText="折扣价" DataFormatString="{0:0.00}" />

@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class OrderTests
@@ -34,5 +35,17 @@ Public Class OrderTests
         Assert.Contains("北京市海淀区学院路1号", slip)
         Assert.Contains("<td>数据库原理</td><td>图书</td><td>￥39.00</td><td>￥29.90</td><td>2</td><td>￥59.80</td>", slip)
         Assert.Contains("￥59.8元", slip)
+
+        ' A product name with markup in it shows as text on every page.
+        admin.Open("pinfo_add.aspx")
+        admin.Post("TextBox1", "印章<红>", "DropDownList1", "文具", "TextBox2", "9", "TextBox3", "10", "TextBox4", "8", "Button2", "添加")
+        Dim pid As String = Regex.Match(admin.Open("pinfo_mat.aspx"), "<td>(\d+)</td><td>印章&lt;红&gt;</td>").Groups(1).Value
+        Dim shopper As Browser = Browser.LoggedIn("onuser.aspx", "zhangsan", "123456")
+        shopper.Open("buyfrom.aspx?pid=" & pid)
+        shopper.Post("Button1", "放入购物车")
+        Assert.Contains("<td>印章&lt;红&gt;</td>", shopper.Open("webform7.aspx"))
+        shopper.Click("结算选中的商品", , {shopper.Field("印章", "checkbox1"), "on"})
+        Dim listid As String = Regex.Matches(admin.Open("webform1.aspx"), "<td>(\d{12})</td>").Last().Groups(1).Value
+        Assert.Contains("<td>印章&lt;红&gt;</td><td>文具</td>", admin.Open("saleinfo.aspx?id=" & listid))
     End Sub
 End Class
