@@ -63,8 +63,8 @@ Public Class pinfo_add
         mycom.Parameters.Add(New OleDbParameter("@pname", pname))
         mycom.Parameters.Add(New OleDbParameter("@pkinds", pkinds))
         mycom.Parameters.Add(New OleDbParameter("@price", price))
-        mycom.Parameters.Add(New OleDbParameter("@pcount", pcount))
         mycom.Parameters.Add(New OleDbParameter("@lprice", lprice))
+        mycom.Parameters.Add(New OleDbParameter("@pcount", pcount))
         mycom.Parameters.Add(New OleDbParameter("@pimg", img))
         mycom.Parameters.Add(New OleDbParameter("@pmsg", pmsg))
         Try

@@ -80,10 +80,10 @@ Public Class BackOfficeTests
     Public Sub ProductsAreAddedWithOrWithoutAPicture()
         Dim admin As Browser = Browser.LoggedIn("login.aspx", "admin", "admin")
         admin.Open("pinfo_add.aspx")
-        Assert.Contains("添加成功 \n');</script>", admin.Post("TextBox1", "橡皮", "DropDownList1", "文具", "TextBox2", "3", "TextBox3", "2.5", "TextBox4", "60", "TextBox6", "白色", "Button2", "添加"))
+        Assert.Contains("添加成功 \n');</script>", admin.Post("TextBox1", "橡皮", "DropDownList1", "文具", "TextBox2", "3", "TextBox3", "60", "TextBox4", "2.5", "TextBox6", "白色", "Button2", "添加"))
         Dim picture As Byte() = {&HFF, &HD8, &HFF, &HD9}
         admin.Open("pinfo_add.aspx")
-        Assert.Contains("添加成功", admin.Post("TextBox1", "尺子", "DropDownList1", "文具", "TextBox2", "4", "TextBox3", "3.5", "TextBox4", "30", "file1", picture, "Button2", "添加"))
+        Assert.Contains("添加成功", admin.Post("TextBox1", "尺子", "DropDownList1", "文具", "TextBox2", "4", "TextBox3", "30", "TextBox4", "3.5", "file1", picture, "Button2", "添加"))
 
         Dim list As String = admin.Open("pinfo_mat.aspx")
         Assert.Matches("<td>橡皮</td><td>文具</td><td>3.00</td><td>2.50</td><td>60</td><td>\\images\\noimges.jpg</td>", list)
