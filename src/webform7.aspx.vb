@@ -138,8 +138,8 @@ Public Class shopcar
         mycon.Open()
         Dim mycom As New OleDbCommand(sql, mycon)
         Dim myread As OleDbDataReader = mycom.ExecuteReader()
-        myread.Read()
-        mylist = myread.GetValue(0) + 1
+        mylist = 1
+        If myread.Read() Then mylist = myread.GetValue(0) + 1
         mycon.Close()
 
     End Function
