@@ -148,6 +148,7 @@ Public Class shopcar
         Dim myid1 = Format(Now(), "yyyyMMdd") & Format(mylist(), "0000")
 
         Dim msum As Double
+        Dim mychecked As Boolean
         Dim mycbox As CheckBox
         Dim myitem As DataGridItem
 
@@ -158,6 +159,7 @@ Public Class shopcar
             mypid = CInt(myitem.Cells(0).Text)
 
             If mycbox.Checked = True Then
+                mychecked = True
                 msum = msum + CDbl(myitem.Cells(7).Text)
 
                 Dim sql As String = "UPDATE tab_salerecord SET state = 1, sdate = now(),lid =" & myid1 & " WHERE  id=" & mypid
@@ -171,6 +173,7 @@ Public Class shopcar
 
         Next
 
+        If Not mychecked Then Exit Sub
         myid = "INSERT INTO tab_salelist ( uid ,listid,sdate,lstate,mcount) values (?,'" & myid1 & "', #" & Now & "#, '未处理' ," & msum & " )"
 
         mycon.Open()
