@@ -55,8 +55,11 @@ Public Class pinfo_mat
         Dim deletestr As String = "DELETE FROM tab_Pinfo WHERE id=" & pkid
         mycon.Open()
         Dim mycmd As New OleDbCommand(deletestr, mycon)
-        mycmd.ExecuteNonQuery()
-        mycon.Close()
+        Try
+            mycmd.ExecuteNonQuery()
+        Finally
+            mycon.Close()
+        End Try
 
         Dim tmpPage As Integer = DataGrid1.CurrentPageIndex
         If (DataGrid1.PageCount - DataGrid1.CurrentPageIndex = 1) And _

@@ -54,8 +54,11 @@ Public Class pkinds_mat
             mycon.Open()
             Dim mycmd As New OleDbCommand(addstr, mycon)
             mycmd.Parameters.AddWithValue("pkinds", TextBox1.Text)
-            mycmd.ExecuteNonQuery()
-            mycon.Close()
+            Try
+                mycmd.ExecuteNonQuery()
+            Finally
+                mycon.Close()
+            End Try
         End If
         BindGrid()
         TextBox1.Text = ""
@@ -66,8 +69,11 @@ Public Class pkinds_mat
         Dim deletestr As String = "DELETE FROM tab_Pkinds WHERE id=" & pkindsid
         mycon.Open()
         Dim mycmd As New OleDbCommand(deletestr, mycon)
-        mycmd.ExecuteNonQuery()
-        mycon.Close()
+        Try
+            mycmd.ExecuteNonQuery()
+        Finally
+            mycon.Close()
+        End Try
 
         Dim tmpPage As Integer = DataGrid1.CurrentPageIndex
         If (DataGrid1.PageCount - DataGrid1.CurrentPageIndex = 1) And _
@@ -107,8 +113,11 @@ Public Class pkinds_mat
 
         Dim mycmd As New OleDbCommand(upstr, mycon)
         mycmd.Parameters.AddWithValue("pkinds", str_pkinds)
-        mycmd.ExecuteNonQuery()
-        mycon.Close()
+        Try
+            mycmd.ExecuteNonQuery()
+        Finally
+            mycon.Close()
+        End Try
 
         DataGrid1.EditItemIndex = -1
         BindGrid()
