@@ -32,13 +32,6 @@
 <asp:Label id="lblpageindex" runat="server" Visible="false">0</asp:Label>
 <asp:Label id="lblpagecount" runat="server" Visible="false" />
 </asp:Panel>
-<font id="FONT1" runat="server"></font>
-<asp:Image id="Image1" runat="server" Visible="false" />
-<asp:TextBox id="TextBox2" runat="server" Visible="false" />
-<asp:TextBox id="TextBox3" runat="server" Visible="false" />
-<asp:TextBox id="TextBox4" runat="server" Visible="false" />
-<asp:TextBox id="TextBox5" runat="server" Visible="false" />
-<asp:Button id="Button2" runat="server" Visible="false" />
 </form>
 </body>
 </html>

@@ -4,7 +4,6 @@
 <body>
 <form id="Form1" method="post" runat="server">
 <font id="FONT1" runat="server"><h3>商品管理</h3></font>
-<asp:DropDownList id="combo1" runat="server" Visible="false" />
 <asp:DataGrid id="DataGrid1" runat="server" AutoGenerateColumns="false" AllowPaging="true" PageSize="10" CellPadding="4">
 <Columns>
 <asp:BoundColumn DataField="id" HeaderText="编号" />
