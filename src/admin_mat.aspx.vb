@@ -76,8 +76,11 @@ Public Class admininfo_mat
             mycom.Parameters.Add(New OleDbParameter("sname", TextBox1.Text))
             mycom.Parameters.Add(New OleDbParameter("spwd", netpasswd))
             mycom.Parameters.Add(New OleDbParameter("spro", TextBox3.Text))
-            mycom.ExecuteNonQuery()
-            mycon.Close()
+            Try
+                mycom.ExecuteNonQuery()
+            Finally
+                mycon.Close()
+            End Try
         Else
             Label4.Text = "请完整填写用户名、密码和权限"
         End If

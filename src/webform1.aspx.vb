@@ -82,8 +82,11 @@ Public Class salelist_mat
                 Dim mycom As New OleDbCommand(sql2, mycon)
                 mycom.Parameters.AddWithValue("?", mystate)
                 mycom.Parameters.AddWithValue("?", myid)
-                mycom.ExecuteNonQuery()
-                mycon.Close()
+                Try
+                    mycom.ExecuteNonQuery()
+                Finally
+                    mycon.Close()
+                End Try
 
 
             End If
