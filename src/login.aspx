@@ -1,4 +1,4 @@
-<%@ Page AutoEventWireup="false" Inherits="minishop.WebForm1" %>
+<%@ Page AutoEventWireup="false" Inherits="minishop.login" %>
 <html>
 <head><meta charset="utf-8"><title>管理员登录</title></head>
 <body>

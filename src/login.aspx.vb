@@ -1,7 +1,7 @@
 Imports System.Configuration
 Imports System.Data.OleDb
 Imports System.Web.Security.FormsAuthentication
-Public Class WebForm1
+Public Class login
     Inherits System.Web.UI.Page
 
 #Region " Web Form Designer Generated Code "

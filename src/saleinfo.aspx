@@ -1,4 +1,4 @@
-<%@ Page AutoEventWireup="false" Inherits="minishop.WebForm3" %>
+<%@ Page AutoEventWireup="false" Inherits="minishop.saleinfo" %>
 <html>
 <head><meta charset="utf-8"><title>定单</title></head>
 <body>

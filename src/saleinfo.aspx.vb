@@ -1,5 +1,5 @@
 Imports System.Data.OleDb
-Public Class WebForm3
+Public Class saleinfo
     Inherits System.Web.UI.Page
     Dim myconstr As String
     Dim mycon As OleDbConnection
