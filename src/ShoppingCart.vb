@@ -7,9 +7,9 @@ Public Class ShoppingCart
         myconstr = ConfigurationSettings.AppSettings("constr") & Server.MapPath(".") & ConfigurationSettings.AppSettings("dbs")
 
         Dim mycon As New OleDb.OleDbConnection(myconstr)
-        Dim myce As String
-        myce = "INSERT INTO tab_salerecord(pid,uid,sdate) VALUES (" & pid & "," & uid & ",#" & Now & "#)"
-        Dim mycom As New OleDb.OleDbCommand(myce, mycon)
+        Dim sql As String
+        sql = "INSERT INTO tab_salerecord(pid,uid,sdate) VALUES (" & pid & "," & uid & ",#" & Now & "#)"
+        Dim mycom As New OleDb.OleDbCommand(sql, mycon)
         mycon.Open()
         mycom.ExecuteNonQuery()
         mycon.Close()

@@ -40,12 +40,12 @@ Public Class admininfo_mat
         mycon = New OleDbConnection(myconstr)
     End Sub
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim cname As String
-        cname = ""
+        Dim mypro As String
+        mypro = ""
         If Not Session("pro") Is Nothing Then
-            cname = Session("pro")
+            mypro = Session("pro")
         End If
-        If cname <> "1" Then
+        If mypro <> "1" Then
             Response.Redirect("NOpro.htm")
         Else
             If IsPostBack = False Then

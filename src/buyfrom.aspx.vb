@@ -62,13 +62,13 @@ Public Class buyfrom
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim mysql As New ShoppingCart
+        Dim mycart As New ShoppingCart
         If Session("uid") Is Nothing Then
             Response.Write("<script>alert('\n 你尚未登录，请登录后再购买 \n');</script>")
         Else
             Dim userid As Object
             userid = Session("uid")
-            mysql.shopcar_add(ViewState.Item("pid"), userid)
+            mycart.shopcar_add(ViewState.Item("pid"), userid)
             Response.Write("<script>alert('\n 你所购商品已经加入购物车 \n');</script>")
         End If
     End Sub

@@ -75,15 +75,15 @@ Public Class pinfo_mat
         BindGrid()
     End Sub
 
-    Private Sub DataGrid1_PageIndexChanged1(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles DataGrid1.PageIndexChanged
+    Private Sub DataGrid1_PageIndexChanged(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles DataGrid1.PageIndexChanged
         DataGrid1.CurrentPageIndex = e.NewPageIndex
         BindGrid()
     End Sub
 
     Private Sub DataGrid1_EditCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles DataGrid1.EditCommand
-        Dim idid As String = e.Item.Cells.Item(0).Text
+        Dim pkid As String = e.Item.Cells.Item(0).Text
 
-        Response.Write("<script language='javascript'>open('pinfo_edit.aspx?id=" & idid & "','编辑','" & _
+        Response.Write("<script language='javascript'>open('pinfo_edit.aspx?id=" & pkid & "','编辑','" & _
         "width=500,height=400,left=150,top=150,resizable=0,scrollbars=0,status=no,toolbar=no,location=no,menu=no')</script>")
 
     End Sub

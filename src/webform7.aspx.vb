@@ -145,24 +145,24 @@ Public Class shopcar
     End Function
     Sub updatered()
 
-        Dim myid1 = Format(Now(), "yyyyMMdd") & Format(mylist(), "0000")
+        Dim listid = Format(Now(), "yyyyMMdd") & Format(mylist(), "0000")
 
         Dim msum As Double
         Dim mychecked As Boolean
         Dim mycbox As CheckBox
         Dim myitem As DataGridItem
 
-        Dim myid As String
-        Dim mypid As Integer
+        Dim addstr As String
+        Dim myid As Integer
         For Each myitem In DataGrid1.Items
             mycbox = myitem.FindControl("checkbox1")
-            mypid = CInt(myitem.Cells(0).Text)
+            myid = CInt(myitem.Cells(0).Text)
 
             If mycbox.Checked = True Then
                 mychecked = True
                 msum = msum + CDbl(myitem.Cells(7).Text)
 
-                Dim sql As String = "UPDATE tab_salerecord SET state = 1, sdate = now(),lid =" & myid1 & " WHERE  id=" & mypid
+                Dim sql As String = "UPDATE tab_salerecord SET state = 1, sdate = now(),lid =" & listid & " WHERE  id=" & myid
 
                 mycon.Open()
 
@@ -174,10 +174,10 @@ Public Class shopcar
         Next
 
         If Not mychecked Then Exit Sub
-        myid = "INSERT INTO tab_salelist ( uid ,listid,sdate,lstate,mcount) values (?,'" & myid1 & "', #" & Now & "#, '未处理' ," & msum & " )"
+        addstr = "INSERT INTO tab_salelist ( uid ,listid,sdate,lstate,mcount) values (?,'" & listid & "', #" & Now & "#, '未处理' ," & msum & " )"
 
         mycon.Open()
-        Dim mycom1 As New OleDbCommand(myid, mycon)
+        Dim mycom1 As New OleDbCommand(addstr, mycon)
         mycom1.Parameters.AddWithValue("?", CInt(Me.ViewState("userid")))
         mycom1.ExecuteNonQuery()
         mycon.Close()
