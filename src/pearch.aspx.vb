@@ -65,7 +65,7 @@ Public Class pearch
         Dim da As New OleDbDataAdapter(sqlstr, mycon)
         Dim ds As New DataSet
         Dim pageindex As Integer = CInt(lblpageindex.Text)
-        Dim startindex As Integer = CInt(pageindex * 3)
+        Dim startindex As Integer = pageindex * 3
         da.Fill(ds, startindex, 3, "pimg,price,pname,pmsg,lprice,id")
         Dim dv = New DataView(ds.Tables(0))
         DataList1.DataSource = dv
@@ -102,19 +102,19 @@ Public Class pearch
     End Sub
 
     Private Sub LinkButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkButton1.Click
-        If CDbl(lblpageindex.Text) <= CDbl(0) Then
+        If CDbl(lblpageindex.Text) <= 0 Then
 
         Else
-            lblpageindex.Text = CDbl(lblpageindex.Text) - CDbl(1)
+            lblpageindex.Text = CDbl(lblpageindex.Text) - 1
             Bindlist(ViewState.Item("sqlstr"))
         End If
     End Sub
 
     Private Sub LinkButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkButton2.Click
-        If CDbl(lblpageindex.Text) + CDbl(1) >= CDbl(lblpagecount.Text) Then
+        If CDbl(lblpageindex.Text) + 1 >= CDbl(lblpagecount.Text) Then
 
         Else
-            lblpageindex.Text = CDbl(lblpageindex.Text) + CDbl(1)
+            lblpageindex.Text = CDbl(lblpageindex.Text) + 1
             Bindlist(ViewState.Item("sqlstr"))
         End If
     End Sub

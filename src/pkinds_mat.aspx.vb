@@ -103,7 +103,7 @@ Public Class pkinds_mat
     Private Sub DataGrid1_UpdateCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles DataGrid1.UpdateCommand
         Dim pkindsid As Integer = CInt(e.Item.Cells.Item(0).Text)
 
-        Dim str_pkinds As String = CType(e.Item.Cells(1).Controls(0), System.Web.UI.WebControls.TextBox).Text.ToString()
+        Dim str_pkinds As String = CType(e.Item.Cells(1).Controls(0), System.Web.UI.WebControls.TextBox).Text
 
         Dim upstr As String = "UPDATE tab_pkinds SET tab_pkinds.pkinds = ? WHERE id=" & pkindsid
 
