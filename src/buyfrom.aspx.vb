@@ -66,9 +66,7 @@ Public Class buyfrom
         If Session("uid") Is Nothing Then
             Response.Write("<script>alert('\n 你尚未登录，请登录后再购买 \n');</script>")
         Else
-            Dim userid As Object
-            userid = Session("uid")
-            mycart.shopcar_add(ViewState.Item("pid"), userid)
+            mycart.shopcar_add(ViewState.Item("pid"), Session("uid"))
             Response.Write("<script>alert('\n 你所购商品已经加入购物车 \n');</script>")
         End If
     End Sub

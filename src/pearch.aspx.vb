@@ -135,8 +135,7 @@ Public Class pearch
         If Session("uid") Is Nothing Then
             Response.Write("<script>alert('\n 你尚未登录，请登录后再购买 \n');</script>")
         Else
-            Dim uid = Session("uid")
-            c.shopcar_add(pid, uid)
+            c.shopcar_add(pid, Session("uid"))
             Response.Write("<script>alert('\n 你所购商品已经加入购物车 \n');</script>")
         End If
 

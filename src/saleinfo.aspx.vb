@@ -32,9 +32,7 @@ Public Class saleinfo
         If Session("pro") Is Nothing Then
             Response.Redirect("NOpro.htm")
         End If
-        Dim mystr As String = Request("id")
-
-        BindRed(mystr)
+        BindRed(Request("id"))
 
     End Sub
     Sub BindRed(ByVal myid As String)
